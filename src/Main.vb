@@ -101,6 +101,7 @@ Public Class Main
             Dim responseStream As System.IO.Stream = response.GetResponseStream()
             Dim sr As System.IO.StreamReader = New System.IO.StreamReader(responseStream, enc)
             strResponse = sr.ReadToEnd()
+            response.Close()
             Return strResponse
         Catch ex As Exception
             ErrorCatcher(ex.ToString)
@@ -192,7 +193,7 @@ Public Class Main
             Dim stAccount As String = txtID.Text
             Dim stPassword As String = txtPassword.Text
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 0}})
-            Dim stStr As String = "https://prod-24.japaneast.logic.azure.com:443/workflows/<WORKFLOW_ID>/triggers/manual/paths/invoke?api-version=2016-06-01&sp=%2Ftriggers%2Fmanual%2Frun&sv=1.0&sig=<SIGNATURE>"
+            Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
             Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)
@@ -222,7 +223,7 @@ Public Class Main
             Dim stAccount As String = txtID.Text
             Dim stPassword As String = txtPassword.Text
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 1}})
-            Dim stStr As String = "https://prod-24.japaneast.logic.azure.com:443/workflows/<WORKFLOW_ID>/triggers/manual/paths/invoke?api-version=2016-06-01&sp=%2Ftriggers%2Fmanual%2Frun&sv=1.0&sig=<SIGNATURE>"
+            Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
             Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)

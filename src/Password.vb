@@ -68,7 +68,7 @@ Public Class Password
             Dim requestBody As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", account}, {"password", currentPassword}, {"action", 2}, {"newpassword", newPassword}})
 
             ' APIのURL
-            Dim apiUrl As String = "https://prod-24.japaneast.logic.azure.com:443/workflows/YOUR_WORKFLOW_ID/triggers/manual/paths/invoke?api-version=2016-06-01&sp=%2Ftriggers%2Fmanual%2Frun&sv=1.0&sig=YOUR_SIGNATURE"
+            Dim apiUrl As String = ConfigurationManager.AppSettings("ApiUrl")
 
             ' APIを呼び出してログインを試みる
             Dim apiResponse As String = frmMain.CallAPIMethod(apiUrl, "POST", requestBody, "application/json")
