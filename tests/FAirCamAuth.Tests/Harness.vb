@@ -82,6 +82,21 @@ Public Module Harness
 
 End Module
 
+''' <summary>Each test starts from a clean registry key and leaves no form or key behind.</summary>
+Public MustInherit Class FormTests
+    Implements IDisposable
+
+    Protected Sub New()
+        ClearRegistry()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        DisposeForms()
+        ClearRegistry()
+    End Sub
+
+End Class
+
 ''' <summary>
 ''' The licence server's stand-in, run as its own process on the port that the tests' ApiUrl setting
 ''' names; it collects the request bodies that the stand-in prints.

@@ -1,18 +1,13 @@
 ''' <summary>Login, logout and password change, each refused by the licence server's stand-in.</summary>
 Public Class LicenceServerTests
-    Implements IClassFixture(Of LicenceServerStandIn), IDisposable
+    Inherits FormTests
+    Implements IClassFixture(Of LicenceServerStandIn)
 
     Private ReadOnly server As LicenceServerStandIn
 
     Public Sub New(ByVal server As LicenceServerStandIn)
         Me.server = server
         server.Forget()
-        ClearRegistry()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        DisposeForms()
-        ClearRegistry()
     End Sub
 
     <Fact>

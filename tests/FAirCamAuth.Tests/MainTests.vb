@@ -1,15 +1,6 @@
 ''' <summary>The login menu without the licence server: its start, a stored login, the CAM program and the rules under them.</summary>
 Public Class MainTests
-    Implements IDisposable
-
-    Public Sub New()
-        ClearRegistry()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        DisposeForms()
-        ClearRegistry()
-    End Sub
+    Inherits FormTests
 
     <Fact>
     Public Sub StartsLoggedOutWithNoLoginStored()
