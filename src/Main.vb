@@ -151,6 +151,7 @@ Public Class Main
             If System.Diagnostics.Process.GetProcessesByName(Process).Length > 1 Then
                 MessageBox.Show("多重起動はできません。")
                 Me.Close()
+                Exit Sub
             End If
             If System.Environment.MachineName = Decrypt(ReadReg("Code")) Then
                 txtID.Text = ReadReg("ID")
@@ -195,6 +196,7 @@ Public Class Main
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 0}})
             Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
             Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
+            If strRes Is Nothing Then Exit Sub ' CallAPIMethod has shown its error already
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)
             Dim strOption As String = ac.result
@@ -225,6 +227,7 @@ Public Class Main
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 1}})
             Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
             Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
+            If strRes Is Nothing Then Exit Sub ' CallAPIMethod has shown its error already
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)
             Dim strOption As String = ac.result

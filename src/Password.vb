@@ -51,6 +51,13 @@ Public Class Password
     新しいパスワードと新しいパスワード（確認）が
     一致しません。正しく入力してください。
     "
+                ' The same text in both boxes means the format check failed, not the match.
+                If strNewPassword = strConfirmPassword Then
+                    strMsg = "
+    新しいパスワードは空白を含めずに
+    1文字以上で入力してください。
+    "
+                End If
                 MessageBox.Show(strMsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
@@ -72,6 +79,7 @@ Public Class Password
 
             ' APIを呼び出してログインを試みる
             Dim apiResponse As String = frmMain.CallAPIMethod(apiUrl, "POST", requestBody, "application/json")
+            If apiResponse Is Nothing Then Exit Sub ' CallAPIMethod has shown its error already
 
             Dim serializer As New JavaScriptSerializer()
             Dim result As Main.AccountInfo = serializer.Deserialize(Of Main.AccountInfo)(apiResponse)

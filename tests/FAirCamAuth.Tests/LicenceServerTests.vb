@@ -72,7 +72,7 @@ Public Class LicenceServerTests
         Assert.Equal(3, boxes.Count)
         Assert.All(boxes, Sub(box) Assert.Equal("エラー", box(0)))
         Assert.Contains("一致しません", boxes(0)(1))
-        Assert.Contains("一致しません", boxes(1)(1))
+        Assert.Contains("空白を含めずに", boxes(1)(1))
         Assert.Contains("パスワードの変更に失敗しました。", console.ToString())
         Assert.Equal(storedPassword, StoredValue("ACode"))
         Assert.False(form.Visible)

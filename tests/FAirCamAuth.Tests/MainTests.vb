@@ -73,8 +73,7 @@ Public Class MainTests
 
         Dim boxes As List(Of String()) = Answering(Sub() form.btnLogin.PerformClick())
 
-        Assert.Equal(2, boxes.Count)
-        Assert.All(boxes, Sub(box) Assert.Equal("エラー", box(0)))
+        Assert.Equal("エラー", Assert.Single(boxes)(0))
         Assert.True(form.btnLogin.Visible)
         Assert.True(form.txtID.Enabled)
         Assert.Null(StoredValue("Code"))
