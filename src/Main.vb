@@ -137,8 +137,8 @@ Public Class Main
     Public strPCName As String
 
     Sub ErrorCatcher(ByVal strErrMsg As String)
-        Dim method As New System.Diagnostics.StackTrace()
-        Dim strMethod As String = method.GetFrame(1).GetMethod().Name
+        Dim trace As New System.Diagnostics.StackTrace()
+        Dim strMethod As String = trace.GetFrame(1).GetMethod().Name
         Console.WriteLine("Error Method : " & strMethod & vbCrLf & strErrMsg)
         strErrMsg = vbCrLf & "    ログインもしくはログアウトをすることが出来ませんでした。" & vbCrLf & "    以下の内容をご確認ください。" & vbCrLf & vbCrLf & "    ①インターネットに接続されていることをご確認ください。" & vbCrLf & "    ②ログインIDまたはパスワードが間違っています。" & vbCrLf & "    正しく入力してください。※大文字と小文字は区別されます。" & vbCrLf & "    ③他のPCでログインしている可能性があります。" & vbCrLf & "    ログアウトしてからお試しください。" & vbCrLf & "    "
         MessageBox.Show(strErrMsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -147,8 +147,8 @@ Public Class Main
 
     Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Dim Process As String = System.Diagnostics.Process.GetCurrentProcess().ProcessName
-            If System.Diagnostics.Process.GetProcessesByName(Process).Length > 1 Then
+            Dim strProcessName As String = System.Diagnostics.Process.GetCurrentProcess().ProcessName
+            If System.Diagnostics.Process.GetProcessesByName(strProcessName).Length > 1 Then
                 MessageBox.Show("多重起動はできません。")
                 Me.Close()
                 Exit Sub
@@ -194,8 +194,8 @@ Public Class Main
             Dim stAccount As String = txtID.Text
             Dim stPassword As String = txtPassword.Text
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 0}})
-            Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
-            Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
+            Dim stUrl As String = ConfigurationManager.AppSettings("ApiUrl")
+            Dim strRes As String = CallAPIMethod(stUrl, "POST", stParam, "application/json")
             If strRes Is Nothing Then Exit Sub ' CallAPIMethod has shown its error already
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)
@@ -225,8 +225,8 @@ Public Class Main
             Dim stAccount As String = txtID.Text
             Dim stPassword As String = txtPassword.Text
             Dim stParam As String = New JavaScriptSerializer().Serialize(New Dictionary(Of String, Object) From {{"account", stAccount}, {"password", stPassword}, {"action", 1}})
-            Dim stStr As String = ConfigurationManager.AppSettings("ApiUrl")
-            Dim strRes As String = CallAPIMethod(stStr, "POST", stParam, "application/json")
+            Dim stUrl As String = ConfigurationManager.AppSettings("ApiUrl")
+            Dim strRes As String = CallAPIMethod(stUrl, "POST", stParam, "application/json")
             If strRes Is Nothing Then Exit Sub ' CallAPIMethod has shown its error already
             Dim serial As New JavaScriptSerializer
             Dim ac As AccountInfo = serial.Deserialize(Of AccountInfo)(strRes)
